@@ -54,6 +54,7 @@ Public Class ConfigManager
 			xmldoc.AppendChild(xmldoc.CreateElement(ConfigSectionName))
 			xmldoc.Save(m_FileName)
 		Else
+			If m_Cripta Then DeCriptaFile(m_FileName)
 			xmldoc.Load(m_FileName)
 		End If
 		'Cripta

@@ -130,7 +130,7 @@ Public Class ConnSQL
         Dim oAdapter As New OleDb.OleDbDataAdapter(oCommand)
         'Definiamo il dataset
         Dim oDs As New DataSet
-        oAdapter.Fill(oDs, "tabella")
+        oAdapter.Fill(oDs, tabella)
 
         'Distruggiamo oggetti
         oCommand.Dispose()

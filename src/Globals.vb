@@ -83,7 +83,13 @@ Public Class Globals
     Public Shared Cry As New Crypto("<CONFIG_CRYPTO_KEY>")
     Public Shared CryXml As New Crypto("<XML_CRYPTO_KEY>")
     Public Shared CryCloud As New Crypto("<CLOUD_CRYPTO_KEY>")
-    Public Shared ConnCloud As New ConnSQL("Provider=SQLOLEDB.1;Password=" & CryCloud.DecryptData("") & ";Persist Security Info=True;User ID=" & CryCloud.DecryptData("") & "@logserver;Initial Catalog=dblogger;Encrypt=True;Data Source=tcp:logserver.example,1433;TrustServerCertificate=False;MultipleActiveResultSets=False")
+    ' Built on first use: a ConnSQL creates an OleDbConnection, which throws where OLE DB is missing (Mono).
+    Private Shared ReadOnly LazyConnCloud As New Lazy(Of ConnSQL)(Function() New ConnSQL("Provider=SQLOLEDB.1;Password=" & CryCloud.DecryptData("") & ";Persist Security Info=True;User ID=" & CryCloud.DecryptData("") & "@logserver;Initial Catalog=dblogger;Encrypt=True;Data Source=tcp:logserver.example,1433;TrustServerCertificate=False;MultipleActiveResultSets=False"))
+    Public Shared ReadOnly Property ConnCloud As ConnSQL
+        Get
+            Return LazyConnCloud.Value
+        End Get
+    End Property
 
 
     Public Shared Discovering As Boolean = False

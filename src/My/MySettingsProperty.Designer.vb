@@ -5,9 +5,9 @@ Namespace My
     Friend Module MySettingsProperty
 
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>
-        Friend ReadOnly Property Settings() As Global.BlogXmlViewer.Settings
+        Friend ReadOnly Property Settings() As Global.BlogXmlViewer.My.MySettings
             Get
-                Return Global.BlogXmlViewer.Settings.Default
+                Return Global.BlogXmlViewer.My.MySettings.Default
             End Get
         End Property
     End Module
