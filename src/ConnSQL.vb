@@ -21,6 +21,8 @@ Public Class ConnSQL
         Try
             If myconnection.State = ConnectionState.Closed Then
                 Connetti()
+                ' Connetti shows a failed open instead of throwing, so the state tells.
+                VerificaConnessione = myconnection.State = ConnectionState.Open
             End If
         Catch ex As Exception
             VerificaConnessione = False
@@ -169,7 +171,7 @@ Public Class ConnSQL
         Dim sql As String = "select " & campo & " from " & tabella & " where " & indice & " = ?"
         Dim risp As OleDb.OleDbDataReader
         risp = EseguiConValore(sql, codice)
-        If risp.HasRows Then
+        If risp IsNot Nothing AndAlso risp.HasRows Then
             risp.Read()
             If Not isnumber Then
                 tmpVal = Trim(IfNull(risp(campo), ""))
@@ -184,7 +186,7 @@ Public Class ConnSQL
                 tmpVal = "0"
             End If
         End If
-        risp.Close()
+        risp?.Close()
         Return tmpVal
     End Function
 
@@ -200,11 +202,11 @@ Public Class ConnSQL
         Dim sql As String = "select top 1 " & campo & " from " & tabella & " order by " & campo & " desc"
         Dim risp As OleDb.OleDbDataReader
         risp = Esegui(sql)
-        If risp.HasRows Then
+        If risp IsNot Nothing AndAlso risp.HasRows Then
             risp.Read()
             tmpVal = risp(campo).ToString
         End If
-        risp.Close()
+        risp?.Close()
         Return tmpVal
     End Function
 
@@ -221,10 +223,10 @@ Public Class ConnSQL
     Public Function EsisteRecord(campo As String, tabella As String, where As String, chiave As String, comma As String) As Boolean
         Dim sql As String = "select " & campo & " from " & tabella & " where " & where & " = ?"
         Using risp = EseguiConValore(sql, chiave)
-            If risp.HasRows Then
+            If risp IsNot Nothing AndAlso risp.HasRows Then
                 EsisteRecord = True
             End If
-            risp.Close()
+            risp?.Close()
         End Using
     End Function
 
@@ -240,13 +242,13 @@ Public Class ConnSQL
         EsisteCampo = False
         Dim sql As String = "select " & campo & " from " & tabella & " where ID = " & id
         Using risp = Esegui(sql)
-            If risp.HasRows Then
+            If risp IsNot Nothing AndAlso risp.HasRows Then
                 risp.Read()
                 If risp(campo).ToString <> "0" And risp(campo).ToString <> "" Then
                     EsisteCampo = True
                 End If
             End If
-            risp.Close()
+            risp?.Close()
         End Using
     End Function
 

@@ -122,6 +122,7 @@ Public Class FrmVisualizzaXML
 
             If OFD.ShowDialog = DialogResult.OK Then
                 NomeFile = OFD.FileName
+                If data IsNot Nothing Then data.Rows.Clear()
                 Apri(NomeFile)
             End If
 

@@ -119,18 +119,21 @@ Public Class Globals
         rd.Dispose()
 
         Dim tmptempFile As String = Path.GetTempFileName
-        Dim wt As New StreamWriter(tmptempFile)
-        wt.Write(Globals.CryXml.DecryptData(tex))
-        wt.Close()
-        wt.Dispose()
         Dim ds As New DataSet()
-        Dim settings As New XmlReaderSettings()
-        settings.DtdProcessing = DtdProcessing.Prohibit
-        settings.XmlResolver = Nothing
-        Using xr As XmlReader = XmlReader.Create(tmptempFile, settings)
-            ds.ReadXml(xr)
-        End Using
-        File.Delete(tmptempFile)
+        ' The decrypted text is deleted even when decryption or reading fails.
+        Try
+            Using wt As New StreamWriter(tmptempFile)
+                wt.Write(Globals.CryXml.DecryptData(tex))
+            End Using
+            Dim settings As New XmlReaderSettings()
+            settings.DtdProcessing = DtdProcessing.Prohibit
+            settings.XmlResolver = Nothing
+            Using xr As XmlReader = XmlReader.Create(tmptempFile, settings)
+                ds.ReadXml(xr)
+            End Using
+        Finally
+            File.Delete(tmptempFile)
+        End Try
         Return ds
     End Function
 

@@ -118,21 +118,21 @@ Public Class OdbcDataAccess
 
                 da.UpdateCommand = cmdBuild.GetUpdateCommand
             Else
-                da.UpdateCommand = New OdbcCommand(UpdateSQL, conn)
+                da.UpdateCommand = New OdbcCommand(UpdateSQL, cmd.Connection, cmd.Transaction)
             End If
 
             'effettua l'insert
             If InsertSQL.Trim.Length = 0 Then
                 da.InsertCommand = cmdBuild.GetInsertCommand
             Else
-                da.InsertCommand = New OdbcCommand(InsertSQL, conn)
+                da.InsertCommand = New OdbcCommand(InsertSQL, cmd.Connection, cmd.Transaction)
             End If
 
             'effettua la delete
             If DeleteSQL.Trim.Length = 0 Then
                 da.DeleteCommand = cmdBuild.GetDeleteCommand
             Else
-                da.DeleteCommand = New OdbcCommand(DeleteSQL, conn)
+                da.DeleteCommand = New OdbcCommand(DeleteSQL, cmd.Connection, cmd.Transaction)
             End If
 
             If Me.conn.State = ConnectionState.Closed Then

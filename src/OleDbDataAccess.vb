@@ -117,21 +117,21 @@ Public Class OleDbDataAccess
 
                 da.UpdateCommand = cmdBuild.GetUpdateCommand
             Else
-                da.UpdateCommand = New OleDb.OleDbCommand(UpdateSQL, conn)
+                da.UpdateCommand = New OleDb.OleDbCommand(UpdateSQL, cmd.Connection, cmd.Transaction)
             End If
 
             'effettua l'insert
             If InsertSQL.Trim.Length = 0 Then
                 da.InsertCommand = cmdBuild.GetInsertCommand
             Else
-                da.InsertCommand = New OleDb.OleDbCommand(InsertSQL, conn)
+                da.InsertCommand = New OleDb.OleDbCommand(InsertSQL, cmd.Connection, cmd.Transaction)
             End If
 
             'effettua la delete
             If DeleteSQL.Trim.Length = 0 Then
                 da.DeleteCommand = cmdBuild.GetDeleteCommand
             Else
-                da.DeleteCommand = New OleDb.OleDbCommand(DeleteSQL, conn)
+                da.DeleteCommand = New OleDb.OleDbCommand(DeleteSQL, cmd.Connection, cmd.Transaction)
             End If
 
             If Me.conn.State = ConnectionState.Closed Then

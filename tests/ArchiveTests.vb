@@ -7,7 +7,7 @@ Public Class ArchiveTests
 
     <Fact>
     Public Sub ApriShowsTheRowsDecryptedAndRefreshReadsThemOnce()
-        Using frm As New FrmVisualizzaXML(""), answers As New Dialogs(Archive(Row(1), Row(2)))
+        Using frm As New FrmVisualizzaXML(""), answers As New Dialogs(Archive(Row(1), Row(2)), Archive(Row(2)))
             frm.Show()
             Click(frm, "Refresh")
             Assert.Empty(ShownRows(frm))
@@ -18,6 +18,8 @@ Public Class ArchiveTests
             Assert.Equal(True, data.Rows(0)("IsLogin"))
             Click(frm, "Refresh")
             Assert.Equal(Expected, ShownRows(frm))
+            Click(frm, "Apri")
+            Assert.Equal({Expected(1)}, ShownRows(frm))
             Assert.Empty(answers.Messages)
         End Using
     End Sub

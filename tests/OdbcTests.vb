@@ -74,9 +74,13 @@ Public Class OdbcTests
     <Fact>
     Public Sub ARolledBackTransactionLeavesTheTable()
         Dim db As IBaseDataAccess = WithTable("uno")
+        Dim ds As DataSet = db.OttieniDataSet("SELECT id, nome FROM prova", True)
+        ds.Tables(0).Rows(0)("nome") = "UNO"
         Dim t As IDbTransaction = db.OttieniTransazione()
         db.EseguiNonQuery(t, "INSERT INTO prova (id, nome) VALUES (?, ?)", db.OttieniParametro("id", 2), db.OttieniParametro("nome", "due"))
         db.EseguiNonQuery(t, "DELETE FROM prova WHERE id = ?", db.OttieniParametro("id", 1))
+        Dim err As Exception = Nothing
+        Assert.True(db.SalvaDataset(t, "SELECT id, nome FROM prova", ds, err, "UPDATE prova SET nome = upper(nome)", "", ""), err?.Message)
         t.Rollback()
         Assert.Equal({"uno"}, Names(db))
         db.Disconnetti()
