@@ -165,8 +165,7 @@ Public Class OleDbDataAccess
     ''' </summary>
     Public Function OttieniDataSet(ByVal sSQL As String, ByVal FillSchema As Boolean, ByVal cmdType As CommandType, ByVal ParamArray params() As System.Data.IDataParameter) As DataSet Implements BlogXmlViewer.IBaseDataAccess.OttieniDataSet
 
-        ' The text given to the constructor is replaced by sSQL below before anything runs.
-        Dim cmd As New OleDbCommand(m_sConn, conn)
+        Dim cmd As New OleDbCommand(sSQL, conn)
         Dim da As New OleDbDataAdapter(cmd)
         Dim ds As New DataSet
 
@@ -220,7 +219,7 @@ Public Class OleDbDataAccess
 
     Public Function EseguiNonQuery(ByVal Transazione As IDbTransaction, ByVal sSQL As String, ByVal cmdType As CommandType, ByVal ParamArray params() As System.Data.IDataParameter) As Integer Implements BlogXmlViewer.IBaseDataAccess.EseguiNonQuery
 
-        Dim cmd As New OleDbCommand(m_sConn, conn)
+        Dim cmd As New OleDbCommand(sSQL, conn)
         Dim RecordAff As Integer = 0
         Try
 
@@ -268,7 +267,7 @@ Public Class OleDbDataAccess
     Public Function EseguiScalar(ByVal sSQL As String, ByVal cmdType As CommandType, ByVal ParamArray params() As System.Data.IDataParameter) As Object Implements BlogXmlViewer.IBaseDataAccess.EseguiScalar
 
         Dim ret As Object = Nothing
-        Dim cmd As New OleDbCommand(m_sConn, conn)
+        Dim cmd As New OleDbCommand(sSQL, conn)
         Try
 
             cmd.Connection = conn
@@ -308,7 +307,7 @@ Public Class OleDbDataAccess
     Public Function EseguiReader(ByVal sSQL As String, ByVal cmdType As CommandType, ByVal ParamArray params() As System.Data.IDataParameter) As IDataReader Implements BlogXmlViewer.IBaseDataAccess.EseguiReader
 
         Dim ret As OleDbDataReader = Nothing
-        Dim cmd As New OleDbCommand(m_sConn, conn)
+        Dim cmd As New OleDbCommand(sSQL, conn)
         Try
 
             cmd.Connection = conn
