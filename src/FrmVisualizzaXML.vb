@@ -116,8 +116,7 @@ Public Class FrmVisualizzaXML
 
     Private Sub BarApri_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarApri.ItemClick
         Try
-            Dim path2 As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments
-            OFD.InitialDirectory = path2
+            OFD.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
             OFD.Filter = "File XML|*.xml"
 
             If OFD.ShowDialog = DialogResult.OK Then
