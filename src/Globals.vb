@@ -61,7 +61,7 @@ Public Class Globals
         End Get
         Set(value As String)
             value = Cry.EncryptData(value)
-            CR.SalvaConfig("Lingua", value.ToString())
+            CR.SalvaConfig("Lingua", value)
         End Set
     End Property
     ''' <summary>
