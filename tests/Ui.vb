@@ -4,7 +4,7 @@ Imports BlogXmlViewer
 
 ''' <summary>
 ''' Drives the window as a user does: the bar items and the grid as they show on screen, the program
-''' started as Sub Main starts it, and the dialogs that a job opens answered from a timer.
+''' started as Sub Main starts it, and the dialogs that a click opens answered from a timer.
 ''' </summary>
 Friend Module Ui
     Friend ReadOnly Fields As String() = {"IDEvent", "Category", "Type", "Source", "Host", "User", "Message", "Name", "Date", "IsLogin", "IsAdmin", "NomeAdmin"}
